@@ -40,7 +40,15 @@ Public Class BribeDor
 
     'Application start and exit
     Public Shared Sub Main()
+        AddHandler Application.ThreadException, AddressOf ShowThreadException
         Application.Run(New BribeDor)
+    End Sub
+    ''' <summary>
+    ''' Shows an error that an event handler leaves and goes on, as .NET's own dialog does; Mono
+    ''' would end the program.
+    ''' </summary>
+    Private Shared Sub ShowThreadException(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        MsgBox(e.Exception.Message)
     End Sub
 
     ''' <summary>
@@ -134,7 +142,7 @@ Public Class BribeDor
             Elnevio1.Brightness = CInt(Options1.txtBrightness.Value)
             Elnevio1.MaximumHeight = CInt(Options1.txtCharacterHeight.Value)
             Elnevio1.MaximumWidth = CInt(Options1.txtCharacterWidth.Value)
-            Elnevio1.MaximumCharacters = CInt(Options1.txtFilterSize.Value)
+            Elnevio1.MaximumSize = CInt(Options1.txtFilterSize.Value)
         End If
 
     End Sub
@@ -469,7 +477,7 @@ Public Class BribeDor
         If myURL = Nothing Then
             myURL = "http://www.regnow.com/softsell/nph-softsell.cgi?item=YOUR-ITEM-ID"
         End If
-        Process.Start("IExplore.exe", myURL)
+        System.Diagnostics.Process.Start("IExplore.exe", myURL)
 
     End Sub
 
