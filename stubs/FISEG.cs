@@ -316,7 +316,8 @@ namespace FISEG
 			for (int y = 0; y < height; y++)
 				for (int x = 0; x < width; x++)
 					if (mInk[x, y]) ink.Add(new Point(x, y));
-			double bestAngle = 0;
+			// Steps of a quarter degree; on a tie the smaller turn wins.
+			int bestStep = 0;
 			double bestScore = -1;
 			for (int step = -20; step <= 20; step++)
 			{
@@ -326,16 +327,16 @@ namespace FISEG
 				foreach (Point p in ink)
 					bins[(int)Math.Round(p.Y - p.X * slope) + offset]++;
 				double score = bins.Sum(n => (double)n * n);
-				if (score > bestScore || (score == bestScore && Math.Abs(step) < Math.Abs(bestAngle * 4)))
+				if (score > bestScore || (score == bestScore && Math.Abs(step) < Math.Abs(bestStep)))
 				{
 					bestScore = score;
-					bestAngle = step * 0.25;
+					bestStep = step;
 				}
 			}
-			if (bestAngle == 0)
+			if (bestStep == 0)
 				return;
-			double sin = Math.Sin(bestAngle * Math.PI / 180);
-			double cos = Math.Cos(bestAngle * Math.PI / 180);
+			double sin = Math.Sin(bestStep * 0.25 * Math.PI / 180);
+			double cos = Math.Cos(bestStep * 0.25 * Math.PI / 180);
 			double cx = width / 2.0;
 			double cy = height / 2.0;
 			bool[,] turned = new bool[width, height];
