@@ -276,9 +276,11 @@ namespace FISEG
 			row.BottomBorder = pGlyphs.Max(g => g.Y2);
 			row.Height = row.BottomBorder - row.TopBorder + 1;
 			row.BorderMargin = row.BottomBorder - baseline;
-			// Gaps between the letters of a word stay under 0.4 of the letters' height above the
-			// baseline; the gap of a space is wider.
-			row.HalfSpace = Math.Max(2, (int)Math.Round(0.4 * (baseline - row.TopBorder + 1)));
+			// Gaps between the letters of a word stay within 0.35 of the height that most glyphs stand
+			// above the baseline (the small letters', or the capitals' in a row of capitals); the gap
+			// of a space is wider, even where the next glyph leans into it.
+			List<int> heights = pGlyphs.Select(g => baseline - g.Y1 + 1).OrderBy(h => h).ToList();
+			row.HalfSpace = Math.Max(2, (int)(0.35 * heights[heights.Count / 2]));
 			row.BlackCountAverage = (int)pGlyphs.Average(g => g.Count);
 			return row;
 		}

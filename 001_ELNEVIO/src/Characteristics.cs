@@ -871,7 +871,7 @@ namespace ELNEVIO
 						tFound = false;
 						tCount++;
 					}
-					else
+					else if(!mMatrix.GetIndexPixel(tX, tY))
 					{
 						tFound = true;
 					}

@@ -954,6 +954,7 @@ namespace ELNEVIO
                 _Merged = (int)pItem["Merged"];
                 _HashTableIndex = Convert.ToInt32(pItem["HashTableIndex"]);
                 _RowNumber = Convert.ToInt32(pItem["RowNumber"]);
+                _ColumnNumber = Convert.ToInt32(pItem["ColumnNumber"]);
                 
                 iHeight = Y2 - Y1 + 1;
                 iWidth = X2 - X1 + 1;

@@ -99,6 +99,8 @@ namespace ELNEVIO
 				return "";
 			}
 			string _Text = pCharacter.Answers[_Best];
+			ArrayList _Word = (ArrayList)mWords[mWords.Count - 1];
+			string _Previous = _Word.Count > 0 ? ((Character)_Word[_Word.Count - 1]).Text : "";
 			string _Small = _Text == "0" ? "o" : _Text.ToLower();
 			if (_Text.Length == 1 && SIZE_PAIRS.IndexOf(_Small) >= 0)
 			{
@@ -115,6 +117,11 @@ namespace ELNEVIO
 				{
 					_Text = _Small.ToUpper();
 				}
+			}
+			else if (_Text == "I" && _Values[1] != -1 && _Previous.Length == 1 && Char.IsLower(_Previous[0]))
+			{
+				// The font draws l and I alike: a bar that follows a small letter in its word is l.
+				_Text = "l";
 			}
 			else if (_Text == "," || _Text == "'")
 			{

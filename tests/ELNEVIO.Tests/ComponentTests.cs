@@ -75,10 +75,15 @@ namespace ELNEVIO.Tests
 		[Fact]
 		public void AllFourNetworksReadTwoLines()
 		{
-			AssertRead(Processed(Page("Quick Brown Fox\nJumps 2026 Over")), "Quick Brown Fox\r\nJumps 2026 Over");
+			// The gaps before J and T are narrow; the bars of l in a word read as l.
+			AssertRead(Processed(Page("Quick Brown Fox Jumps Over The\nHello World 2026")),
+				"Quick Brown Fox Jumps Over The\r\nHello World 2026");
 		}
 
-		/// <summary>One character set alone takes the single-network path, whose text opens each row with " \r\n".</summary>
+		/// <summary>
+		/// One character set alone takes the single-network path, whose text opens each row with " \r\n";
+		/// its statistics list numbers the glyphs' columns.
+		/// </summary>
 		[Theory]
 		[InlineData(Ocr.CharacterSet.UpperCase, "THE QUICK FOX")]
 		[InlineData(Ocr.CharacterSet.LowerCase, "brown fox over")]
@@ -88,12 +93,16 @@ namespace ELNEVIO.Tests
 		{
 			Ocr ocr = Processed(Page(pText), o =>
 			{
+				o.Statistics = true;
 				o.AnalyzeUpperCaseCharacters = pSet == Ocr.CharacterSet.UpperCase;
 				o.AnalyzeLowerCaseCharacters = pSet == Ocr.CharacterSet.LowerCase;
 				o.AnalyzeNumericCharacters = pSet == Ocr.CharacterSet.Numeric;
 				o.AnalyzeSpecialCharacters = pSet == Ocr.CharacterSet.SpecialCharacters;
 			});
 			AssertRead(ocr, " \r\n" + pText);
+			IEnumerable<int> columns = Statistics(ocr).Items.Cast<ListViewItem>().Where(i => i.SubItems.Count > 1)
+				.Select(i => int.Parse(i.SubItems[2].Text));
+			Assert.Equal(Enumerable.Range(0, pText.Replace(" ", "").Length), columns);
 		}
 
 		[Fact]
@@ -180,6 +189,7 @@ namespace ELNEVIO.Tests
 			Characteristics holes = new Characteristics(Z);
 			holes.SetMatrix(ocr.OriginalSample(0));
 			Assert.Equal(1, holes.GetHoles());
+			Assert.Equal(2, holes.MiddleCount());
 			holes.SetMatrix(ocr.OriginalSample(1));
 			Assert.Equal(2, holes.GetHoles());
 			Assert.StartsWith(@"{\rtf", ocr.OriginalSampleString(0));

@@ -31,6 +31,7 @@ namespace ELNEVIO.Tests
 			Add(page, 10, 42, "B", 0.9, "b", 0.7);               // surest network
 			Add(page, 10, 42, "O", 0.6, "o", 0.8);               // tall: capital
 			Add(page, 20, 42, "C", 0.8, "c", 0.7);               // small: small letter
+			Add(page, 10, 42, "I", 0.9, "l", 0.8);               // a bar after a small letter: l
 			Add(page, 10, 42, "O", 0.6, "o", 0.8, "0", 0.7);     // tall and the digit surer than the capital
 			Add(page, 20, 42, "O", -1, "o", -1, "0", 0.8);      // small, but no lower case network ran
 			page.AddWord();
@@ -41,8 +42,9 @@ namespace ELNEVIO.Tests
 			page.AddWord();
 			page.AddWord();
 			Add(page, 60, 92, "X", 0.9, "x", 0.5);
+			Add(page, 60, 92, "I", 0.9, "l", 0.8);               // a bar after a capital: I
 			page.ProcessRow(1);
-			Assert.Equal("BOc00 ,'\r\nX", page.GetText());
+			Assert.Equal("BOcl00 ,'\r\nXI", page.GetText());
 		}
 
 		[Fact]
