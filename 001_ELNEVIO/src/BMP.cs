@@ -102,6 +102,7 @@ namespace ELNEVIO
                 if (pBitmapImageFile.Trim().Length == 0)
                 {
                     SG.SegmentBitmap = new Bitmap(1, 1);
+                    return SG.SegmentBitmap;
                 }
 
                 if (!System.IO.File.Exists(pBitmapImageFile))

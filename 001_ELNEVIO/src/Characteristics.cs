@@ -1144,7 +1144,7 @@ namespace ELNEVIO
 					tX = 0;
 					if(!GetIndexPixelOriented(pOrientation, pMirror, tX, tY))
 					{
-						while(!GetIndexPixelOriented(pOrientation, pMirror, tX, tY))
+						while(tX < tWidth && !GetIndexPixelOriented(pOrientation, pMirror, tX, tY))
 						{
 							tWidthSave = tX;
 							tWidthCount++;
@@ -1161,7 +1161,7 @@ namespace ELNEVIO
 					}
 					tHeightSave = tY;
 					tY++;
-					if(tY >= Height)
+					if(tY >= tHeight)
 					{
 						break;
 					}

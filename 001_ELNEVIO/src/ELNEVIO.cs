@@ -618,8 +618,13 @@ namespace ELNEVIO
 
                 mText = "";
                 mTextDemo = "";
-                mAbort = false;
-                SG.Abort = false;
+                // Process_Start has already cleared the flags, so an abort that comes before this
+                // line still stops the threaded run.
+                if (!mThreadProcessing)
+                {
+                    mAbort = false;
+                    SG.Abort = false;
+                }
                 mProgress = 0;
 
                 #region Initialize Objects
@@ -1695,18 +1700,19 @@ namespace ELNEVIO
 			{
 				return mPictureBox;
 			}
-			// A new Render is created for the assigned box. A null box leaves the existing Render
-			// in place.
+			// A new Render is created for the assigned box, and the old Render's mouse handlers
+			// are taken off the old box. A null box leaves the existing Render in place.
 			set
 			{
+				System.Windows.Forms.PictureBox tOldBox = mPictureBox;
 				mPictureBox = value;
 				if(mPictureBox != null)
 				{
-                    if (PictureBox != null)
+                    if (PictureBox != null && tOldBox != null)
                     {
-                        mPictureBox.MouseDown -= new MouseEventHandler(PictureBox.MouseDown);
-                        mPictureBox.MouseMove -= new MouseEventHandler(PictureBox.MouseMove);
-                        mPictureBox.MouseUp -= new MouseEventHandler(PictureBox.MouseUp);
+                        tOldBox.MouseDown -= new MouseEventHandler(PictureBox.MouseDown);
+                        tOldBox.MouseMove -= new MouseEventHandler(PictureBox.MouseMove);
+                        tOldBox.MouseUp -= new MouseEventHandler(PictureBox.MouseUp);
                     }
                     PictureBox = new FIPIC.Render(DateTime.Now.Day * DateTime.Now.Month, value);
 				}

@@ -349,14 +349,15 @@ Public Class BribeDor
     End Sub
     ''' <summary>
     ''' Errors from stopping the thread are ignored, so the button and flag state are always
-    ''' restored. mAbort is left True for the running process to report.
+    ''' set. Process stays disabled until the running process leaves its wait loop and restores
+    ''' it. mAbort is left True for the running process to report.
     ''' </summary>
     Private Sub Process_Abort()
         Try
             Elnevio1.Process_Abort(myThread)
         Catch ex As Exception
         Finally
-            cbProcess.Enabled = True
+            cbProcess.Enabled = False
             cbAbort.Enabled = False
             mAbort = True
             Cursor.Current = Cursors.Arrow

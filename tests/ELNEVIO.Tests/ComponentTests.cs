@@ -185,13 +185,16 @@ namespace ELNEVIO.Tests
 		[Fact]
 		public void GlyphQueriesAfterProcessing()
 		{
-			Ocr ocr = Processed(Page("OB"));
+			Ocr ocr = Processed(Page("OBj"));
 			Characteristics holes = new Characteristics(Z);
 			holes.SetMatrix(ocr.OriginalSample(0));
 			Assert.Equal(1, holes.GetHoles());
 			Assert.Equal(2, holes.MiddleCount());
 			holes.SetMatrix(ocr.OriginalSample(1));
 			Assert.Equal(2, holes.GetHoles());
+			// Sample 4 is the j with its dot; the blank rows between them do not end the corner search.
+			holes.SetMatrix(ocr.OriginalSample(4));
+			Assert.Equal(6, holes.GetUpperLeftCorner());
 			Assert.StartsWith(@"{\rtf", ocr.OriginalSampleString(0));
 			Assert.Equal(FISEG.Segment.GRID, ocr.ReducedSampleString(1).Split(new[] { @"\par" }, StringSplitOptions.None).Length - 1);
 			Assert.Equal(new Size(ocr.OriginalSample(1).Width, ocr.OriginalSample(1).Height), ocr.DeskewRowImage(1).Size);
