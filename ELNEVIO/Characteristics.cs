@@ -1,6 +1,5 @@
 using System;
 using System.Collections;
-using ELNEVIO;
 using FISEG;
 
 namespace ELNEVIO
@@ -180,7 +179,6 @@ namespace ELNEVIO
 				tTemp = pX;
 				pX = pY;
 				pY = tTemp;
-				pX = pX;
 				pY = Height - pY - 1;
 			}
 			if(pOrientation == 180)
@@ -194,12 +192,10 @@ namespace ELNEVIO
 				pX = pY;
 				pY = tTemp;
 				pX = Width - pX - 1;
-				pY = pY;
 			}
 			if(pMirror)
 			{
 				pX = Width - pX - 1;
-				pY = pY;
 			}
 		}
 		
@@ -325,7 +321,7 @@ namespace ELNEVIO
 				{
 					// Prints the hole-fill state of each pixel as a digit: 0 blank, 1 ink, 2 to 5
 					// the border fills, 6 and 7 the two holes.
-					Console.Write(Convert.ToInt32(mCharacterList[tY * Width + tX]).ToString());
+					Console.Write(mCharacterList[tY * Width + tX].ToString());
 				}
 				Console.WriteLine("");
 			}
@@ -423,7 +419,6 @@ namespace ELNEVIO
 				}
 				/* Left */
 				tX = 0;
-				tY = 0;
 				for(tY = 0;tY<Height;tY++)
 				{
 					HolesProcessCoordinate(tX, tY, HOLE_LEFT);
@@ -444,9 +439,8 @@ namespace ELNEVIO
 				}
 				return HoleCount;
 			}
-			catch(Exception e)
+			catch(Exception)
 			{
-				e.Message.ToString();
 				// Any exception, including indexing before SetMatrix, yields -1 rather than a
 				// count.
 				return -1;
@@ -608,31 +602,27 @@ namespace ELNEVIO
 		/// </summary>
 		private void HolesAddCoordinate(int pX, int pY, byte pStatus)
 		{
-			int tX = pX;
-			int tY = pY;
-			if(tX < 0 || tX >= Width || tY < 0 || tY >= Height)
+			if(pX < 0 || pX >= Width || pY < 0 || pY >= Height)
 			{
 				return;
 			}
-			int tIndex = tY * Width + tX;
+			int tIndex = pY * Width + pX;
 			if(mCharacterList[tIndex] != 0)
 			{
 				return;
 			}
-			HoleCRD item = new HoleCRD(tX, tY, pStatus);
+			HoleCRD item = new HoleCRD(pX, pY, pStatus);
 			mProcessList.Add(item);
 		}
 
 		private void HolesProcessCoordinate(int pX, int pY, byte pStatus)
 		{
-			int tX = pX;
-			int tY = pY;
-			int tIndex = tY * Width + tX;
+			int tIndex = pY * Width + pX;
 			if(mCharacterList[tIndex] == HOLE_BLANK)
 			{
 				mCharacterList[tIndex] = pStatus;
 			}
-			HolesAddBlock(tX, tY, pStatus);
+			HolesAddBlock(pX, pY, pStatus);
 		}
 
 		/// <summary>
@@ -641,17 +631,15 @@ namespace ELNEVIO
 		/// </summary>
 		private void HolesAddBlock(int pX, int pY, byte pStatus)
 		{
-			int tX = pX;
-			int tY = pY;
-			int tIndex = tY * Width + tX;
+			int tIndex = pY * Width + pX;
 			if(mCharacterList[tIndex] == HOLE_FILLED)
 			{
 				return;
 			}
-			HolesAddCoordinate(tX, tY-1, pStatus);
-			HolesAddCoordinate(tX+1, tY, pStatus);
-			HolesAddCoordinate(tX, tY+1, pStatus);
-			HolesAddCoordinate(tX-1, tY, pStatus);
+			HolesAddCoordinate(pX, pY-1, pStatus);
+			HolesAddCoordinate(pX+1, pY, pStatus);
+			HolesAddCoordinate(pX, pY+1, pStatus);
+			HolesAddCoordinate(pX-1, pY, pStatus);
 		}
 
 		/// <summary>
@@ -680,9 +668,7 @@ namespace ELNEVIO
 
 		private int HolesProcessListFind(int pX, int pY)
 		{
-			int tX = pX;
-			int tY = pY;
-			HoleCRD item = new HoleCRD(tX, tY);
+			HoleCRD item = new HoleCRD(pX, pY);
 			if(mProcessList.Count == 0)
 			{
 				return -1;
@@ -706,26 +692,22 @@ namespace ELNEVIO
 
 		public bool BreakTopRight(decimal pMargin, decimal pTruncate)
 		{
-			bool tResult = BreakStem(0, false, pMargin, pTruncate);
-			return tResult;
+			return BreakStem(0, false, pMargin, pTruncate);
 		}
 
 		public bool BreakTopLeft(decimal pMargin, decimal pTruncate)
 		{
-			bool tResult = BreakStem2(0, true, pMargin, pTruncate);
-			return tResult;
+			return BreakStem2(0, true, pMargin, pTruncate);
 		}
 
 		public bool BreakBottomRight(decimal pMargin, decimal pTruncate)
 		{
-			bool tResult = BreakStem(180, true, pMargin, pTruncate);
-			return tResult;
+			return BreakStem(180, true, pMargin, pTruncate);
 		}
 
 		public bool BreakBottomLeft(decimal pMargin, decimal pTruncate)
 		{
-			bool tResult = BreakStem(180, false, pMargin, pTruncate);
-			return tResult;
+			return BreakStem(180, false, pMargin, pTruncate);
 		}
 
 		/// <summary>
@@ -829,11 +811,9 @@ namespace ELNEVIO
 			int tMax = 0;
 			try
 			{
-				tX = mHalfWidth - mHorizontalMargin;
-				for(tX = tX; tX <= mHalfWidth + mHorizontalMargin; tX++)
+				for(tX = mHalfWidth - mHorizontalMargin; tX <= mHalfWidth + mHorizontalMargin; tX++)
 				{
 					tSpace = 0;
-					tY = 0;
 					for(tY = 0; tY < Height; tY++)
 					{
 						if(mMatrix.GetIndexPixel(tX, tY))
@@ -895,12 +875,10 @@ namespace ELNEVIO
 			int tMax = 0;
 			try
 			{
-				tY = 0;
 				for(tY = 0; tY <= mHalfHeight; tY++)
 				{
 					tSpace = 0;
-					tX = Width - 1;
-					for(tX = tX; tX >= 0; tX--)
+					for(tX = Width - 1; tX >= 0; tX--)
 					{
 						if(mMatrix.GetIndexPixel(tX, tY))
 						{
@@ -929,12 +907,10 @@ namespace ELNEVIO
 			int tMax = 0;
 			try
 			{
-				tY = mHalfHeight - mVerticalMargin;
-				for(tY = tY; tY <= mHalfHeight + mVerticalMargin; tY++)
+				for(tY = mHalfHeight - mVerticalMargin; tY <= mHalfHeight + mVerticalMargin; tY++)
 				{
 					tSpace = 0;
-					tX = Width - 1;
-					for(tX = tX; tX >= 0; tX--)
+					for(tX = Width - 1; tX >= 0; tX--)
 					{
 						if(mMatrix.GetIndexPixel(tX, tY))
 						{
@@ -963,12 +939,10 @@ namespace ELNEVIO
 			int tMax = 0;
 			try
 			{
-				tX = mHalfWidth - mHorizontalMargin;
-				for(tX = tX; tX <= mHalfWidth + mHorizontalMargin; tX++)
+				for(tX = mHalfWidth - mHorizontalMargin; tX <= mHalfWidth + mHorizontalMargin; tX++)
 				{
 					tSpace = 0;
-					tY = Height - 1;
-					for(tY = tY; tY >= 0; tY--)
+					for(tY = Height - 1; tY >= 0; tY--)
 					{
 						if(mMatrix.GetIndexPixel(tX, tY))
 						{
@@ -997,12 +971,10 @@ namespace ELNEVIO
 			int tMax = 0;
 			try
 			{
-				tY = mHalfHeight - mVerticalMargin;
-				for(tY = tY; tY <= mHalfHeight + mVerticalMargin; tY++)
+				for(tY = mHalfHeight - mVerticalMargin; tY <= mHalfHeight + mVerticalMargin; tY++)
 				{
 					tSpace = 0;
-					tX = 0;
-					for(tX = tX; tX < Width; tX++)
+					for(tX = 0; tX < Width; tX++)
 					{
 						if(mMatrix.GetIndexPixel(tX, tY))
 						{
@@ -1034,12 +1006,10 @@ namespace ELNEVIO
 			int tCount = 0;
 			try
 			{
-				tY = 0;
-				for(tY = tY;tY<Height;tY++)
+				for(tY = 0;tY<Height;tY++)
 				{
 					tCount = 0;
-					tX = 0;
-					for(tX = tX;tX<Width;tX++)
+					for(tX = 0;tX<Width;tX++)
 					{
 						if(mMatrix.GetIndexPixel(tX, tY))
 						{	
@@ -1070,12 +1040,10 @@ namespace ELNEVIO
 			int tCount = 0;
 			try
 			{
-				tY = Height - 1;
-				for(tY = tY;tY>=0;tY--)
+				for(tY = Height - 1;tY>=0;tY--)
 				{
 					tCount = 0;
-					tX = 0;
-					for(tX = tX;tX<Width;tX++)
+					for(tX = 0;tX<Width;tX++)
 					{
 						if(mMatrix.GetIndexPixel(tX, tY))
 						{	
@@ -1097,26 +1065,22 @@ namespace ELNEVIO
 
 		public int GetUpperLeftCorner()
 		{
-			int tResult = GetCorner(0, false);
-			return tResult;
+			return GetCorner(0, false);
 		}
 
 		public int GetUpperRightCorner()
 		{
-			int tResult = GetCorner(270, false);
-			return tResult;
+			return GetCorner(270, false);
 		}
 
 		public int GetLowerLeftCorner()
 		{
-			int tResult = GetCorner(90, false);
-			return tResult;
+			return GetCorner(90, false);
 		}
 
 		public int GetLowerRightCorner()
 		{
-			int tResult = GetCorner(180, false);
-			return tResult;
+			return GetCorner(180, false);
 		}
 
 		/// <summary>
@@ -1166,7 +1130,6 @@ namespace ELNEVIO
 						break;
 					}
 				}
-				tX = 0;
 				for(tX = 0;tX<Width;tX++)
 				{
 					// Walks the diagonal: x equals y.
@@ -1185,35 +1148,30 @@ namespace ELNEVIO
 					ref tHeightSave);
 				return tCount;
 			}
-			catch(Exception e)
+			catch(Exception)
 			{
-				e.Message.ToString();
 				return -1;
 			}
 		}
 
 		public bool GetTopStem()
 		{
-			bool tResult = GetStem(0, false);
-			return tResult;
+			return GetStem(0, false);
 		}
 
 		public bool GetRightStem()
 		{
-			bool tResult = GetStem(270, false);
-			return tResult;
+			return GetStem(270, false);
 		}
 
 		public bool GetBottomStem()
 		{
-			bool tResult = GetStem(180, true);
-			return tResult;
+			return GetStem(180, true);
 		}
 
 		public bool GetLeftStem()
 		{
-			bool tResult = GetStem(270, true);
-			return tResult;
+			return GetStem(270, true);
 		}
 
 
@@ -1327,9 +1285,8 @@ namespace ELNEVIO
 				}
 				return true;
 			}
-			catch(Exception e)
+			catch(Exception)
 			{
-				e.Message.ToString();
 				return false;
 			}
 		}
@@ -1367,12 +1324,12 @@ namespace ELNEVIO
 						pItem.MaximumWidth = tWidth;
 					}
 					tFound = false;
-					foreach(Means tList2 in tList)
+					foreach(Means tMeans in tList)
 					{
-						if(tList2.Mean == tWidth)
+						if(tMeans.Mean == tWidth)
 						{
 							tFound = true;
-							tList2.MeanCount++;
+							tMeans.MeanCount++;
 							break;
 						}
 					}
@@ -1381,18 +1338,17 @@ namespace ELNEVIO
 						tList.Add(new Means(tWidth, 1));
 					}
 				}
-				foreach(Means tList2 in tList)
+				foreach(Means tMeans in tList)
 				{
-					if(pItem.MeanCount < tList2.MeanCount)
+					if(pItem.MeanCount < tMeans.MeanCount)
 					{
-						pItem.MeanWidth = tList2.Mean;
-						pItem.MeanCount = tList2.MeanCount;
+						pItem.MeanWidth = tMeans.Mean;
+						pItem.MeanCount = tMeans.MeanCount;
 					}
 				}
 			}
-			catch(Exception e)
+			catch(Exception)
 			{
-				e.Message.ToString();
 				return false;
 			}
 			return true;
