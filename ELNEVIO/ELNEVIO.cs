@@ -35,7 +35,7 @@ namespace ELNEVIO
 		private const int PROGRESS_MODULO = 10;
         #endregion
 
-        #region Private Delcarations
+        #region Private Declarations
 
         public System.Threading.Thread Process_Thread = null;
 
@@ -123,7 +123,7 @@ namespace ELNEVIO
 		}
 		#endregion
 
-        #region Intialize Procedure
+        #region Initialize Procedure
         /// <summary>Initialize OCR component</summary>
         private void InitializeOCR()
         {
@@ -273,8 +273,7 @@ namespace ELNEVIO
 		{
 			try
 			{
-				FISEG.BitmapVector sample = BM.OriginalSample(i);
-				return sample.PrintRTF();
+				return BM.OriginalSample(i).PrintRTF();
 			}
 			catch (Exception x)
 			{
@@ -285,8 +284,7 @@ namespace ELNEVIO
 		{
 			try
 			{
-				FISEG.BitmapVector sample = BM.ReducedSample(i);
-				return sample.PrintRTF();
+				return BM.ReducedSample(i).PrintRTF();
 			}
 			catch (Exception x)
 			{
@@ -303,7 +301,6 @@ namespace ELNEVIO
             {
                 #region Variable Initialization
                 Bitmap _Bitmap = new Bitmap(1, 1);
-                FISEG.BitmapVector _Matrix = null;
                 #endregion
 
                 // Go thru collections and get the bitcharacter from the statistics
@@ -311,8 +308,7 @@ namespace ELNEVIO
                 {
                     if (_Row.ID == pID)
                     {
-                        _Matrix = _Row.CharacterMatrix;
-                        _Bitmap = _Matrix.GetBitmap();
+                        _Bitmap = _Row.CharacterMatrix.GetBitmap();
 
                         break;
                     }
@@ -339,7 +335,7 @@ namespace ELNEVIO
             #endregion
 
             _Count = mItemResults.Count;
-            #region Intialize ListView
+            #region Initialize ListView
             pListView.Clear();
             DB.InitializeListView(pListView);
             DB.SetListViewHeadersOCR(pListView);
@@ -630,10 +626,6 @@ namespace ELNEVIO
                 #region Initialize Objects
                 // SG is kept and passed by ref into BMP and DBG, so the segmenter state is shared
                 // by all three.
-                PG = null;
-                BM = null;
-                DB = null;
-
                 PG = new Page(DateTime.Now.Day * DateTime.Now.Month);
                 BM = new BMP(ref SG, DateTime.Now.Day * DateTime.Now.Month);
                 DB = new DBG(ref AS, ref SG, DateTime.Now.Day * DateTime.Now.Month);
@@ -722,15 +714,15 @@ namespace ELNEVIO
         private void ProcessMultipleNetworks()
         {
             #region Variable Definitions
-			string _Results = "";
-            string _Results2 = "";
-            string _Results3 = "";
-            string _Results4 = "";
+			string _Upper = "";
+            string _Lower = "";
+            string _Numeric = "";
+            string _Special = "";
 
-            double _ResultValue = 0;
-            double _ResultValue2 = 0;
-            double _ResultValue3 = 0;
-            double _ResultValue4 = 0;
+            double _UpperValue = 0;
+            double _LowerValue = 0;
+            double _NumericValue = 0;
+            double _SpecialValue = 0;
 
             FISEG.RowStatistic _Row;
             string _InputPattern;
@@ -754,7 +746,7 @@ namespace ELNEVIO
                 SG.LoadSegmentMatrix();
 				SG.FilterX(SG.RemoveHorizontal);
                 SG.FilterY(SG.RemoveVertical);
-                mProgress = 5;
+                mProgress = PROGRESS_MATRIX;
                 SG.GetAllCharacters_Dynamic_ScanHorizontal();
                 mProgress = mProgress + PROGRESS_SEGMENTATION;
                 #endregion
@@ -771,7 +763,7 @@ namespace ELNEVIO
                 }
 
 				_Count = SG.SegementDataView.Count;
-				int _RowCount2 = 0;
+				int _SegmentNumber = 0;
                 foreach (System.Data.DataRowView _Item in SG.SegementDataView)
                 {
 					// Returning here skips building the text, so Text keeps the previous run's
@@ -782,15 +774,15 @@ namespace ELNEVIO
 					}
 					#region Initialize Variables
 					// A score of -1 marks a network that did not run for this glyph.
-					_ResultValue = -1;
-					_ResultValue2 = -1;
-					_ResultValue3 = -1;
-					_ResultValue4 = -1;
+					_UpperValue = -1;
+					_LowerValue = -1;
+					_NumericValue = -1;
+					_SpecialValue = -1;
 					_HashTableIndex = (int)_Item["HashTableIndex"];
 					_PrefixSpace = (int)_Item["PrefixSpace"];
 					_RowNumber = (int)_Item["RowNumber"];
 					_Merged = (int)_Item["Merged"];
-					_RowCount2 = _RowCount2 + 1;
+					_SegmentNumber = _SegmentNumber + 1;
 					#endregion
 
 					#region Read Arrays
@@ -834,29 +826,29 @@ namespace ELNEVIO
 					{ 
 						mUpperCaseCharacterNetwork.NN.InputOneBitPatternToNetwork(_InputPattern);
 						mUpperCaseCharacterNetwork.NN.ForwardPropagateInputPattern();
-						_Results = mUpperCaseCharacterNetwork.GetASCIIValue();
-						_ResultValue = mUpperCaseCharacterNetwork.GetNodeValue();
+						_Upper = mUpperCaseCharacterNetwork.GetASCIIValue();
+						_UpperValue = mUpperCaseCharacterNetwork.GetNodeValue();
 					}
 					if (mLowerCaseAnalyze)
 					{
 						mLowerCaseCharacterNetwork.NN.InputOneBitPatternToNetwork(_InputPattern);
 						mLowerCaseCharacterNetwork.NN.ForwardPropagateInputPattern();
-						_Results2 = mLowerCaseCharacterNetwork.GetASCIIValue();
-						_ResultValue2 = mLowerCaseCharacterNetwork.GetNodeValue();
+						_Lower = mLowerCaseCharacterNetwork.GetASCIIValue();
+						_LowerValue = mLowerCaseCharacterNetwork.GetNodeValue();
 					}
 					if (mNumericAnalyze)
 					{
 						mNumericCharacterNetwork.NN.InputOneBitPatternToNetwork(_InputPattern);
 						mNumericCharacterNetwork.NN.ForwardPropagateInputPattern();
-						_Results3 = mNumericCharacterNetwork.GetASCIIValue();
-						_ResultValue3 = mNumericCharacterNetwork.GetNodeValue();
+						_Numeric = mNumericCharacterNetwork.GetASCIIValue();
+						_NumericValue = mNumericCharacterNetwork.GetNodeValue();
 					}
 					if (mSpecialCharacterAnalyze)
 					{
 						mSpecialCharacterNetwork.NN.InputOneBitPatternToNetwork(_InputPattern);
 						mSpecialCharacterNetwork.NN.ForwardPropagateInputPattern();
-						_Results4 = mSpecialCharacterNetwork.GetASCIIValue();
-						_ResultValue4 = mSpecialCharacterNetwork.GetNodeValue();
+						_Special = mSpecialCharacterNetwork.GetASCIIValue();
+						_SpecialValue = mSpecialCharacterNetwork.GetNodeValue();
 					}
 					// All segments are run through the networks, but only -1 and 3 are added to
 					// the page.
@@ -864,15 +856,15 @@ namespace ELNEVIO
 					{
 						PG.AddCharacter(_HashTableIndex, (int)_Item["RowNumber"], (int)_Item["ColumnNumber"], 
 							(int)_Item["Segment_X1"], (int)_Item["Segment_Y1"], (int)_Item["Segment_X2"], (int)_Item["Segment_Y2"], (int)_Item["Merged"],
-                            (int)_Item["Dot"], (int)_Item["BlackCount"], (int)_Item["PrefixSpace"], _Results, _ResultValue, _Results2, _ResultValue2,
-                            _Results3, _ResultValue3, _Results4, _ResultValue4);
+                            (int)_Item["Dot"], (int)_Item["BlackCount"], (int)_Item["PrefixSpace"], _Upper, _UpperValue, _Lower, _LowerValue,
+                            _Numeric, _NumericValue, _Special, _SpecialValue);
 
 					}
 					_RowPreNumber = _RowNumber;
 					#endregion
 
 					#region Compute Percent Complete
-					ComputeProgress(_RowCount2, _Count);
+					ComputeProgress(_SegmentNumber, _Count);
 					#endregion
 
 				}
@@ -1054,7 +1046,7 @@ namespace ELNEVIO
 				SG.LoadSegmentMatrix();
                 SG.FilterX(SG.RemoveHorizontal);
                 SG.FilterY(SG.RemoveVertical);
-                mProgress = 5;
+                mProgress = PROGRESS_MATRIX;
                 SG.GetAllCharacters_Dynamic_ScanHorizontal();
                 mProgress = mProgress + PROGRESS_SEGMENTATION;
 
@@ -1189,8 +1181,7 @@ namespace ELNEVIO
             // are only fed to the network.
             if (pMerged == -1 || pMerged == 3)
             {
-                // NetworkType 1 is treated as the lower case network.
-                if (mGenericNetwork.NetworkType == 1) // Lower Case Network
+                if (mGenericNetwork.NetworkType == NetworkEngine.NETWORK_LOWER_CASE_CHARACTERS)
                 {
                     if (_Results != "i" && _Results != "j" && pMerged == 3)
                     {
@@ -1358,14 +1349,13 @@ namespace ELNEVIO
 				// A gap in the lower half turns an "i" into a "j".
 				if (_Connected && lCharacter == "i" )
 				{
-					lCharacter = "j";
-					return lCharacter;
+					return "j";
 				}
 				// The first lit column being at or left of the leftmost edge is read as a plain
 				// stem, giving "i".
 				if (_TopMost <= _LeftMost && lCharacter != "i")
 				{
-					return lCharacter = "i";
+					return "i";
 				}
 				return lCharacter;
             }
@@ -1382,13 +1372,13 @@ namespace ELNEVIO
         /// </summary>
         private void VerifyNetworks()
 		{
-			VerifyCharacterFile(0, mUpperCaseCharacterPathFile);
+			VerifyCharacterFile(NetworkEngine.NETWORK_UPPER_CASE_CHARACTERS, mUpperCaseCharacterPathFile);
 
-			VerifyCharacterFile(1, mLowerCaseCharacterPathFile);
+			VerifyCharacterFile(NetworkEngine.NETWORK_LOWER_CASE_CHARACTERS, mLowerCaseCharacterPathFile);
 			
-			VerifyCharacterFile(2, mNumericCharacterPathFile);
+			VerifyCharacterFile(NetworkEngine.NETWORK_NUMERIC_CHARACTERS, mNumericCharacterPathFile);
 
-			VerifyCharacterFile(3, mSpecialCharacterPathFile);
+			VerifyCharacterFile(NetworkEngine.NETWORK_SPECIAL_CHARACTERS, mSpecialCharacterPathFile);
 		}
         #endregion
 
@@ -1409,7 +1399,7 @@ namespace ELNEVIO
                 #endregion
 
                 #region UpperCase
-                if (pNetwork == 0)
+                if (pNetwork == NetworkEngine.NETWORK_UPPER_CASE_CHARACTERS)
                 {
                     if (mUpperCaseCharacterNetwork == null)
                     {
@@ -1419,7 +1409,7 @@ namespace ELNEVIO
                 #endregion
 
                 #region LowerCase
-                if (pNetwork == 1)
+                if (pNetwork == NetworkEngine.NETWORK_LOWER_CASE_CHARACTERS)
                 {
                     if (mLowerCaseCharacterNetwork == null)
                     {
@@ -1429,7 +1419,7 @@ namespace ELNEVIO
                 #endregion
 
                 #region Numeric
-                if (pNetwork == 2)
+                if (pNetwork == NetworkEngine.NETWORK_NUMERIC_CHARACTERS)
                 {
                     if (mNumericCharacterNetwork == null)
                     {
@@ -1439,7 +1429,7 @@ namespace ELNEVIO
                 #endregion
 
                 #region SpecialCharacters
-                if (pNetwork == 3)
+                if (pNetwork == NetworkEngine.NETWORK_SPECIAL_CHARACTERS)
                 {
                     if (mSpecialCharacterNetwork == null)
                     {
@@ -1468,7 +1458,6 @@ namespace ELNEVIO
         private Bitmap GetDemoBitmap(string pText)
         {
             #region Variables
-            string _Text = pText;
             Bitmap _Bitmap = null;
             Graphics _Graphics = null;
             #endregion
@@ -1476,7 +1465,7 @@ namespace ELNEVIO
             try
             {
                 #region Validation
-                if (_Text.Trim().Length == 0)
+                if (pText.Trim().Length == 0)
                 {
                     return new Bitmap(1, 1);
                 }
@@ -1487,7 +1476,7 @@ namespace ELNEVIO
 
                 _Bitmap = new Bitmap(1, 1, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
                 _Graphics = Graphics.FromImage(_Bitmap);
-                SizeF _Size = _Graphics.MeasureString(_Text, lFont);
+                SizeF _Size = _Graphics.MeasureString(pText, lFont);
                 // The measured size is truncated to whole pixels.
                 int _Width = (int)_Size.Width;
                 int _Height = (int)_Size.Height;
@@ -1499,7 +1488,7 @@ namespace ELNEVIO
                 _Bitmap = new Bitmap(_Width, _Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
                 _Graphics = Graphics.FromImage(_Bitmap);
                 _Graphics.FillRectangle(new SolidBrush(System.Drawing.Color.White), new Rectangle(0, 0, _Width, _Height));
-                _Graphics.DrawString(_Text, lFont, new SolidBrush(System.Drawing.Color.Black), 0.0f, 0.0f);
+                _Graphics.DrawString(pText, lFont, new SolidBrush(System.Drawing.Color.Black), 0.0f, 0.0f);
                 #endregion
 
                 return _Bitmap;
@@ -1557,7 +1546,6 @@ namespace ELNEVIO
         /// <summary> Returns the network file location as given.</summary>	
 		private string AddFolder(string pFile)
 		{
-			Directory.GetCurrentDirectory();
 			return pFile;
 		}	
         #endregion
@@ -1580,7 +1568,7 @@ namespace ELNEVIO
 				// The product is computed in int before division, so the remainder is truncated.
 				// Callers pass a count that starts at 1 and a total that is at least the count, so
 				// the divisor is never zero here.
-				this.mProgress = PROGRESS_MATRIX + PROGRESS_SEGMENTATION + Convert.ToInt32((pCharacterCount * PROGRESS_REMAINDER / pCharacterTotal));
+				this.mProgress = PROGRESS_MATRIX + PROGRESS_SEGMENTATION + pCharacterCount * PROGRESS_REMAINDER / pCharacterTotal;
                 // Clamp so a count above the total cannot report more than 100.
                 if (mProgress > 100)
                     mProgress = 100;
@@ -1590,7 +1578,7 @@ namespace ELNEVIO
         #endregion
 
         #region ToDouble
-		// Returns the Doulbe value of PValue
+		// Returns value as a Double
         public double ToDouble(object value) 
 		{
 			 if (value == null) 
@@ -1656,8 +1644,6 @@ namespace ELNEVIO
 			// A null value clears the image without notifying BM.
 			set
 			{
-                if (mBitmap != null)
-                    mBitmap = null;
                 mBitmap = value;
 				if(mBitmap != null)
                 {
@@ -1739,8 +1725,7 @@ namespace ELNEVIO
 			{
 				mBrightness = value;
                 // The 1 to 9 scale is passed on as a fraction, so 7 becomes 0.7.
-                double d = value * 0.1;
-				SG.Brightness = d;
+				SG.Brightness = value * 0.1;
 			}
 		}
         #endregion
@@ -2008,9 +1993,7 @@ namespace ELNEVIO
 		{
 			get
 			{
-				Assembly asm = Assembly.GetExecutingAssembly();
-				string ver = asm.GetName().Version.ToString();
-			return ver;
+				return Assembly.GetExecutingAssembly().GetName().Version.ToString();
 			}
 		}
 
@@ -2057,7 +2040,7 @@ namespace ELNEVIO
 		}
 
 		#endregion
-		#region DemoMesssage
+		#region DemoMessage
 		/// <summary>
 		/// Built at each call and includes the assembly version.
 		/// </summary>
@@ -2133,7 +2116,7 @@ namespace ELNEVIO
 		#endregion
 		#endregion
 
-		#region NetworkFiles Preperties
+		#region NetworkFiles Properties
 
 		[Browsable(true)]
         [Category("NetworkFiles")]
