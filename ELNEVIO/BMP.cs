@@ -12,7 +12,6 @@ namespace ELNEVIO
         private bool INVALID = true;
         private Filters PC = new Filters(DateTime.Now.Day * DateTime.Now.Month);
         private Render PC2 = new Render(DateTime.Now.Day * DateTime.Now.Month);
-        private Errors ERR = new Errors();
         //
         public BMP(ref FISEG.Segment pSG, int pZ)
         {
@@ -152,15 +151,13 @@ namespace ELNEVIO
         //
         public Bitmap ScaleImage(Bitmap pBitmap, int pWidth, int pHeight)
         {
-            Size SizeOriginal = new Size(0, 0);
             if (pBitmap == null)
             {
                 return new Bitmap(1, 1);
             }
             PC2.ImageOriginal = pBitmap;
             PC2.Image = pBitmap;
-            Bitmap bRet = PC2.ScaleImage(pWidth, pHeight);
-            return bRet;
+            return PC2.ScaleImage(pWidth, pHeight);
         }
 
         public void GetBorders(Bitmap pBitmap, int pOrientation, int pBorderMaximum, int pX1, int pY1, int pX2, int pY2,

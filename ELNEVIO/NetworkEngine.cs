@@ -1,6 +1,4 @@
 using System;
-using System.Windows;
-using System.Windows.Forms;
 using FINET;
 
 namespace ELNEVIO
@@ -91,8 +89,7 @@ namespace ELNEVIO
 
 			string result = "";
 
-			int pos = 0;
-			pos = this.mNN.GetNetworkOutputWithHighestValue();
+			int pos = this.mNN.GetNetworkOutputWithHighestValue();
 
 			if (this.mNetworkType == NETWORK_UPPER_CASE_CHARACTERS)
 			{
@@ -115,8 +112,7 @@ namespace ELNEVIO
 		}
 		public double GetNodeValue()
 		{
-			double result = mNN.GetNetworkOutputWithHighestValueValue();
-			return result;
+			return mNN.GetNetworkOutputWithHighestValueValue();
 		}
   /// <summary>
   /// Same mapping for any output index; for the special set, 0 gives "!" and 31 gives "~".
@@ -126,22 +122,19 @@ namespace ELNEVIO
 
    string result = "";
 
-   int pos = 0;
-   pos = pIndex;
-
    switch (mNetworkType)
    {
     case NETWORK_UPPER_CASE_CHARACTERS:
-     result = mNetworkUpperCaseCharacters.Substring(pos, 1);
+     result = mNetworkUpperCaseCharacters.Substring(pIndex, 1);
      break;
     case NETWORK_LOWER_CASE_CHARACTERS:
-     result = mNetworkLowerCaseCharacters.Substring(pos, 1);
+     result = mNetworkLowerCaseCharacters.Substring(pIndex, 1);
      break;
     case NETWORK_NUMERIC_CHARACTERS:
-     result = mNetworkNumericCharacters.Substring(pos, 1);
+     result = mNetworkNumericCharacters.Substring(pIndex, 1);
      break;
     case NETWORK_SPECIAL_CHARACTERS:
-     result = mNetworkSpecialCharacters.Substring(pos, 1);
+     result = mNetworkSpecialCharacters.Substring(pIndex, 1);
      break;
     default :
      break;

@@ -1,5 +1,4 @@
 using System.Collections;
-using System.Data.SqlClient;
 
 namespace ELNEVIO
 {
