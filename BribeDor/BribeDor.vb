@@ -130,11 +130,11 @@ Public Class BribeDor
     Private Sub mnuOption_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOption.Click
         ' NumericUpDown.Value throws if the value is outside the control's Minimum and Maximum, so
         ' these ranges must cover every value the component can hold.
-        Options1.txtDespeckle.Value = CDec(Elnevio1.Despeckle.ToString)
-        Options1.txtBrightness.Value = (Elnevio1.Brightness)
-        Options1.txtCharacterHeight.Value = CDec(Elnevio1.MaximumHeight.ToString)
-        Options1.txtCharacterWidth.Value = CDec(Elnevio1.MaximumWidth.ToString)
-        Options1.txtFilterSize.Value = CDec(Elnevio1.MaximumSize.ToString)
+        Options1.txtDespeckle.Value = Elnevio1.Despeckle
+        Options1.txtBrightness.Value = Elnevio1.Brightness
+        Options1.txtCharacterHeight.Value = Elnevio1.MaximumHeight
+        Options1.txtCharacterWidth.Value = Elnevio1.MaximumWidth
+        Options1.txtFilterSize.Value = Elnevio1.MaximumSize
         Options1.ShowDialog()
         ' Settings are copied back only on OK; Cancel leaves the component unchanged.
         If Options1.DialogResult = DialogResult.OK Then
@@ -234,9 +234,6 @@ Public Class BribeDor
             cbProcess.Enabled = False
             cbProcessFile.Enabled = False
             cbAbort.Enabled = True
-
-            'Clear results
-            Dim myResults As String = ""
 
             'Assign image to Elnevio
             Elnevio1.BitmapImage = Elnevio1.PictureBox.Copy
